@@ -1,0 +1,45 @@
+''' <summary>
+''' Picks one date and closes itself as soon as the user changes the selection.
+''' </summary>
+Public Class DatePickerDialog
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
+    Public Sub New(ByVal value As DateTime)
+        Me.New()
+        SelectedDate = value
+    End Sub
+
+    Public Property SelectedDate() As DateTime
+        Get
+            Return _selectedDate
+        End Get
+        Set(ByVal Value As DateTime)
+            ' The flag stops DateChanged from closing the dialog while a date is set from code, as
+            ' the value constructor does.
+            _progSetting = True
+            _Calendar.SelectionStart = Value
+            _progSetting = False
+        End Set
+    End Property
+
+    Private _progSetting As Boolean
+    Private _selectedDate As DateTime
+
+    Private Sub _Calendar_DateChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DateRangeEventArgs) Handles _Calendar.DateChanged
+        If Not _progSetting Then
+            ' close the dialog
+            _selectedDate = _Calendar.SelectionStart
+            ' Only a date picked by the user reaches here, and that pick ends the dialog with OK.
+            DialogResult = DialogResult.OK
+            Application.DoEvents()
+            Close()
+        End If
+    End Sub
+End Class
