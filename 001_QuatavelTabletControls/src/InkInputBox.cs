@@ -361,6 +361,7 @@ namespace Quatavel.TabletControls
 
         public virtual void Clear()
         {
+            this._recoResult = null;
             this._EditBox.Clear();
             // Without a recognizer, only the edit box is cleared and the control stays in text
             // mode.
