@@ -11,7 +11,7 @@ namespace Quatavel.TabletControls.Tests
     using Microsoft.Ink;
 
     /// <summary>Writes block capitals and digits into an InkInputBox with the mouse, as a user would.</summary>
-    internal static class InkWriter
+    public static class InkWriter
     {
         private static readonly Dictionary<char, int[][]> Letters = new Dictionary<char, int[][]>
         {

@@ -288,7 +288,7 @@ Public Class TaskForm
             Try
                 ' A date that does not parse shows a message, and the task is still saved without
                 ' it.
-                newTask.DueDate = CDate(_DueDateInk.Text)
+                newTask.DueDate = Date.Parse(_DueDateInk.Text)
             Catch ex As FormatException
                 MessageBox.Show("Due date could not be used. It may be formatted incorrectly.", "Due Date", MessageBoxButtons.OK)
             End Try
