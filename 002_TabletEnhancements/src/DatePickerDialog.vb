@@ -1,5 +1,5 @@
 ''' <summary>
-''' Picks one date and closes itself as soon as the user changes the selection.
+''' Picks one date and closes itself as soon as the user picks a date.
 ''' </summary>
 Public Class DatePickerDialog
 
@@ -21,9 +21,10 @@ Public Class DatePickerDialog
             Return _selectedDate
         End Get
         Set(ByVal Value As DateTime)
-            ' The flag stops DateChanged from closing the dialog while a date is set from code, as
-            ' the value constructor does.
+            ' The flag keeps a date set from code, as the value constructor does, from closing the
+            ' dialog.
             _progSetting = True
+            _selectedDate = Value
             _Calendar.SelectionStart = Value
             _progSetting = False
         End Set
@@ -32,7 +33,7 @@ Public Class DatePickerDialog
     Private _progSetting As Boolean
     Private _selectedDate As DateTime
 
-    Private Sub _Calendar_DateChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DateRangeEventArgs) Handles _Calendar.DateChanged
+    Private Sub _Calendar_DateSelected(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DateRangeEventArgs) Handles _Calendar.DateSelected
         If Not _progSetting Then
             ' close the dialog
             _selectedDate = _Calendar.SelectionStart

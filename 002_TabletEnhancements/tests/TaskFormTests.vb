@@ -134,14 +134,20 @@ Public Class TaskFormTests
     Public Sub SelectLinksPickADateStartingFromTheFieldsDate()
         Dim form As TaskForm = Open()
         Dim shown As New List(Of Date)
+        Dim browsedWithoutClosing As New List(Of Boolean)
         Dim pick As Action(Of LinkLabel) =
             Sub(link)
                 Using timer As New Timer With {.Interval = 50}
                     AddHandler timer.Tick, Sub()
                                                timer.Stop()
                                                Dim dialog As DatePickerDialog = System.Windows.Forms.Application.OpenForms.OfType(Of DatePickerDialog)().Single()
-                                               shown.Add(dialog._Calendar.SelectionStart)
-                                               dialog._Calendar.SelectionStart = #5/2/2027#
+                                               Dim calendar As MonthCalendar = dialog._Calendar
+                                               shown.Add(dialog.SelectedDate)
+                                               InkWriter.Mouse(calendar, "OnMouseDown", MouseButtons.Left, calendar.Width - 20, 20)
+                                               InkWriter.Mouse(calendar, "OnMouseUp", MouseButtons.Left, calendar.Width - 20, 20)
+                                               browsedWithoutClosing.Add(calendar.SelectionStart = shown.Last().AddMonths(1) AndAlso dialog.Visible)
+                                               calendar.SelectionStart = #5/2/2027#
+                                               InkWriter.Raise(calendar, "OnDateSelected", New DateRangeEventArgs(#5/2/2027#, #5/2/2027#))
                                            End Sub
                     timer.Start()
                     InkWriter.Raise(link, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
@@ -154,6 +160,7 @@ Public Class TaskFormTests
         pick(form._PickReminderDateLink)
 
         Assert.Equal({#4/17/2027#, Date.Today, Date.Today}, shown)
+        Assert.Equal({True, True, True}, browsedWithoutClosing)
         Assert.Equal(#5/2/2027#.ToShortDateString(), form._DueDateInk.Text)
         Assert.Equal(#5/2/2027#.ToShortDateString(), form._StartDateInk.Text)
         Assert.Equal(#5/2/2027#.ToShortDateString(), form._ReminderDateInk.Text)
