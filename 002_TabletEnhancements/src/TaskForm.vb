@@ -205,8 +205,8 @@ Public Class TaskForm
 
     Private Sub _OptionsDefaultStartMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _OptionsDefaultStartMenu.Click
         _OptionsDefaultStartMenu.Checked = Not _OptionsDefaultStartMenu.Checked
-        ' Fills an empty start date whether the option was just checked or unchecked.
-        If _StartDateInk.IsEmpty Then
+        ' Fills an empty start date when the option was just checked.
+        If _OptionsDefaultStartMenu.Checked AndAlso _StartDateInk.IsEmpty Then
             _StartDateInk.Text = Date.Today.ToShortDateString
         End If
     End Sub
