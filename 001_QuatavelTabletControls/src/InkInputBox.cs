@@ -485,6 +485,7 @@ namespace Quatavel.TabletControls
             pen.Dispose();
             brush2.Dispose();
             brush.Dispose();
+            path.Dispose();
         }
 
         private void _InkSurface_Paint(object sender, PaintEventArgs e)
