@@ -13,7 +13,6 @@ namespace Quatavel.TabletControls
     [DefaultEvent("TextChanged")]
     public class InkInputBox : UserControl
     {
-        private object z__DesignerDummyObject1;
         private InkPicture _InkSurface;
         private TextBox _EditBox;
         private IContainer components;
@@ -23,7 +22,6 @@ namespace Quatavel.TabletControls
         private ToolTip _Tips;
         internal PictureBox _RecoButton;
         private System.Windows.Forms.Timer _LastStrokeTimer;
-        private object z__DesignerDummyObject2;
         private static bool __inkEnable;
         private static bool __pipUnsupported;
         protected string _factoid = "DEFAULT";
@@ -89,9 +87,8 @@ namespace Quatavel.TabletControls
 
         private void InitializeComponent()
         {
-            ResourceManager resources;
             this.components = new Container();
-            resources = new ResourceManager(typeof(InkInputBox));
+            ResourceManager resources = new ResourceManager(typeof(InkInputBox));
             this._InkSurface = new InkPicture();
             this._EditBox = new TextBox();
             this._ToolbarImages = new ImageList(this.components);
