@@ -183,7 +183,7 @@ namespace Quatavel.TabletControls
             {
                 // The new value is always stored and passed to the input panel. The event is
                 // raised only when the value differs.
-                bool flag = value != this._factoid;
+                bool changed = value != this._factoid;
                 this._factoid = value;
                 // The pen input panel keeps its own factoid, so it is updated here as well as
                 // being used by the recognizer context.
@@ -193,7 +193,7 @@ namespace Quatavel.TabletControls
                 }
                 if (this._factoidChanged != null)
                 {
-                    if (flag)
+                    if (changed)
                     {
                         this._factoidChanged(this, EventArgs.Empty);
                     }
@@ -271,12 +271,12 @@ namespace Quatavel.TabletControls
             {
                 // The caption is drawn in the surface's Paint handler, so the surface is
                 // invalidated so that the change shows.
-                bool flag = value != this._caption;
+                bool changed = value != this._caption;
                 this._caption = value;
                 this._InkSurface.Invalidate();
                 if (this._captionChanged != null)
                 {
-                    if (flag)
+                    if (changed)
                     {
                         this._captionChanged(this, EventArgs.Empty);
                     }
@@ -453,35 +453,35 @@ namespace Quatavel.TabletControls
 
         private void _InkSurfacePanel_Paint(object sender, PaintEventArgs e)
         {
-            float num = 5f;
-            RectangleF clientRectangle = (RectangleF)this._InkSurfacePanel.ClientRectangle;
+            float radius = 5f;
+            RectangleF clientRectangle = this._InkSurfacePanel.ClientRectangle;
             clientRectangle.X += 1f;
             clientRectangle.Y += 1f;
             // The rectangle is shrunk, so the 2-pixel border stays inside the panel. Corners are
             // arcs of radius 5, drawn in 10-by-10 squares.
             clientRectangle.Width -= 4f;
             clientRectangle.Height -= 4f;
-            float width = num * 2f;
-            RectangleF rect = new RectangleF(clientRectangle.Location, new SizeF(width, width));
+            float diameter = radius * 2f;
+            RectangleF rect = new RectangleF(clientRectangle.Location, new SizeF(diameter, diameter));
             GraphicsPath path = new GraphicsPath();
             path.AddArc(rect, 180f, 90f);
-            rect.X = clientRectangle.Right - width;
+            rect.X = clientRectangle.Right - diameter;
             path.AddArc(rect, 270f, 90f);
-            rect.Y = clientRectangle.Bottom - width;
+            rect.Y = clientRectangle.Bottom - diameter;
             path.AddArc(rect, 0f, 90f);
             rect.X = clientRectangle.Left;
             path.AddArc(rect, 90f, 90f);
             path.CloseFigure();
-            SolidBrush brush = new SolidBrush(Color.FromArgb(0xea, 0xf5, 0xf8));
-            SolidBrush brush2 = new SolidBrush(Color.Black);
-            Pen pen = new Pen(brush2, 2f);
+            SolidBrush fillBrush = new SolidBrush(Color.FromArgb(0xea, 0xf5, 0xf8));
+            SolidBrush borderBrush = new SolidBrush(Color.Black);
+            Pen pen = new Pen(borderBrush, 2f);
             e.Graphics.InterpolationMode = InterpolationMode.HighQualityBicubic;
             e.Graphics.SmoothingMode = SmoothingMode.AntiAlias;
-            e.Graphics.FillPath(brush, path);
+            e.Graphics.FillPath(fillBrush, path);
             e.Graphics.DrawPath(pen, path);
             pen.Dispose();
-            brush2.Dispose();
-            brush.Dispose();
+            borderBrush.Dispose();
+            fillBrush.Dispose();
             path.Dispose();
         }
 
@@ -492,10 +492,10 @@ namespace Quatavel.TabletControls
             e.Graphics.InterpolationMode = InterpolationMode.HighQualityBicubic;
             e.Graphics.SmoothingMode = SmoothingMode.AntiAlias;
             e.Graphics.TextRenderingHint = TextRenderingHint.ClearTypeGridFit;
-            SizeF ef = e.Graphics.MeasureString(this._caption, font);
+            SizeF captionSize = e.Graphics.MeasureString(this._caption, font);
             // The caption is drawn at its measured size, one pixel above the top, so it sits over
             // the ink area.
-            e.Graphics.DrawString(this._caption, font, brush, new RectangleF(new PointF(2f, -1f), ef));
+            e.Graphics.DrawString(this._caption, font, brush, new RectangleF(new PointF(2f, -1f), captionSize));
             font.Dispose();
             brush.Dispose();
         }
