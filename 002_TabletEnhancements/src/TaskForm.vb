@@ -49,7 +49,7 @@ Public Class TaskForm
     End Function
 #End Region
 
-#Region " Preferencs IO Helpers "
+#Region " Preferences IO Helpers "
     Private Sub SavePreferences()
         Dim storeFile As IsolatedStorageFile
         Dim prefsFile As IsolatedStorageFileStream
@@ -113,7 +113,7 @@ Public Class TaskForm
 #End Region
 
 #Region " Event Rigging and Handling "
-    Private Sub AppointmentForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub TaskForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Preferences must load first because the default start date below depends on one of them.
         LoadPreferences()
         ' These strings match the DropDownList items, so assigning Text selects that item.
@@ -148,8 +148,7 @@ Public Class TaskForm
     End Sub
 
     Private Sub SaveAndNewButtonHandler()
-        Dim newTask As TaskItem
-        newTask = InternalSaveTask()
+        InternalSaveTask()
         ' Only the ink boxes are cleared. Priority, status and comments carry over to the next
         ' task.
         ClearEntriesButtonHandler()
