@@ -98,12 +98,12 @@ Public Class Connect : Implements Extensibility.IDTExtensibility2
         t.Show()
     End Sub
 
-    Private Function LocateButton(ByVal bars As CommandBar, ByVal tag As String) As CommandBarButton
+    Private Function LocateButton(ByVal bar As CommandBar, ByVal tag As String) As CommandBarButton
         Dim ctl As CommandBarControl
 
         ' The search includes nested controls. A match that is not a plain button returns Nothing,
         ' as does no match.
-        ctl = bars.FindControl(MsoControlType.msoControlButton, , tag, True)
+        ctl = bar.FindControl(MsoControlType.msoControlButton, , tag, True)
 
         If TypeOf ctl Is CommandBarButton Then
             Return ctl
